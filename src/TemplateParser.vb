@@ -79,9 +79,8 @@ Public Class TemplateParser
             ' An empty or missing file leaves the previous template and path in place.
             If t <> "" Then
                 Template = t
-                ' The folder is kept for TMPL_INCLUDE. The file name must contain a backslash,
-                ' because otherwise LastIndexOf returns -1 and Substring throws.
-                mTemplatePath = strFileName.Substring(0, strFileName.LastIndexOf("\"))
+                ' The folder is kept for TMPL_INCLUDE.
+                mTemplatePath = Path.GetDirectoryName(strFileName)
             End If
         Catch ex As Exception
             Trace.WriteLine(ex.StackTrace)
