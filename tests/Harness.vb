@@ -147,6 +147,12 @@ Public Class Editor
         If TypeOf o Is MenuItem Then
             CType(o, MenuItem).PerformClick()
         Else
+            ' A person brings the button's tab to the front before clicking it.
+            Dim c As Control = CType(o, Button)
+            Do While c IsNot Nothing
+                If TypeOf c Is TabPage Then CType(c.Parent, TabControl).SelectedTab = CType(c, TabPage)
+                c = c.Parent
+            Loop
             CType(o, Button).PerformClick()
         End If
         Application.DoEvents()
