@@ -19,10 +19,10 @@ Partial Public Class formEditor
             mFileName = value
             ' An empty name resets the title to the product name alone.
             If mFileName <> "" Then
-                If mFileName.IndexOf("\") <> -1 Then
+                If mFileName.IndexOf(System.IO.Path.DirectorySeparatorChar) <> -1 Then
                     ' Only the title loses the directory. mFileName keeps the full path, so
                     ' "C:\data\pts.xml" shows "<product> - pts.xml".
-                    value = mFileName.Substring(mFileName.LastIndexOf("\") + 1)
+                    value = mFileName.Substring(mFileName.LastIndexOf(System.IO.Path.DirectorySeparatorChar) + 1)
                 End If
                 Me.Text = Application.ProductName & " - " & value
             Else

@@ -209,8 +209,10 @@ Public Class Editor
     Public Sub Dispose() Implements IDisposable.Dispose
         Me.mTimer.Stop()
         GetType(GoogleMapsEditor.formEditor).GetField("mDirtyFlag", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(Me.Form, False)
-        Me.Form.Close()
-        Me.Form.Dispose()
+        If Not Me.Form.IsDisposed Then
+            Me.Form.Close()
+            Me.Form.Dispose()
+        End If
         Application.DoEvents()
     End Sub
 End Class
