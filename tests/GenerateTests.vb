@@ -190,4 +190,37 @@ Public Class GenerateTests
                End Sub)
     End Sub
 
+    <Fact>
+    Public Sub ScriptDrawsLinesByModeAndFollowsControlsAndCenter()
+        Ui.Run(Sub()
+                   Using ed As New Editor()
+                       ed.Register("1", "1", "", "A")
+                       ed.Field(Of CheckBox)("checkNotShowMarker").Checked = True
+                       ed.Register("2", "2", "", "A")
+                       ed.Register("3", "3", "", "B")
+                       ed.Register("4", "4", "", "A")
+                       Dim script As Func(Of Integer, String) = Function(mode)
+                                                                     ed.Field(Of ComboBox)("comboDrawPolyline").SelectedIndex = mode
+                                                                     Return CStr(ed.Call("RenderingData_JavaScript", "K", "map"))
+                                                                 End Function
+                       Assert.DoesNotContain("points_", script(0))
+                       Dim one As String = script(1)
+                       Assert.Equal(4, Regex.Matches(one, "points_1\.push").Count)
+                       Assert.Equal(1, Regex.Matches(one, "new GPolyline").Count)
+                       Dim byGenre As String = script(2)
+                       Assert.Equal(2, Regex.Matches(byGenre, "points_1\.push").Count)
+                       Assert.Contains("points_2.push(new GPoint(3, 3));gme_map.addOverlay(new GPolyline(points_2));", byGenre)
+                       Assert.Contains("points_3.push(new GPoint(4, 4));gme_map.addOverlay(new GPolyline(points_3));", byGenre)
+                       Assert.Equal(3, Regex.Matches(byGenre, "addGMarker\(\d").Count)
+                       Assert.Contains("gme_map.centerAndZoom(new GPoint(1, 1), 3);gme_map.addControl(new GLargeMapControl());gme_map.addControl(new GMapTypeControl());", byGenre)
+                       ed.Field(Of RadioButton)("radioMapControlPanelS").Checked = True
+                       ed.Field(Of CheckBox)("checkMapControlSatellite").Checked = False
+                       ed.SelectRow(2)
+                       Assert.Contains("gme_map.centerAndZoom(new GPoint(3, 3), 3);gme_map.addControl(new GSmallMapControl());" & Environment.NewLine, script(0))
+                       ed.Field(Of RadioButton)("radioMapControlPanelN").Checked = True
+                       Assert.DoesNotContain("MapControl", script(0))
+                   End Using
+               End Sub)
+    End Sub
+
 End Class

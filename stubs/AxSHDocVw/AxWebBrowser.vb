@@ -93,8 +93,10 @@ Namespace AxSHDocVw
             Me.mLocationURL = url
             Me.mDocument = New mshtml.HTMLDocumentClass(html)
             Me.textboxAddress.Text = url
-            Me.textboxPage.Text = HttpUtility.HtmlDecode(Regex.Replace(Regex.Replace(html, _
-                "<(script|style)\b.*?</\1\s*>", "", RegexOptions.IgnoreCase Or RegexOptions.Singleline), "<[^>]*>", ""))
+            ' The page's text: scripts left out, a line break after each block, tags dropped.
+            Dim text As String = Regex.Replace(html, "<(script|style)\b.*?</\1\s*>", "", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
+            text = Regex.Replace(text, "<(br|/p|/h[1-6]|/div|/li|/title|/pre|/form)\b[^>]*>", vbCrLf, RegexOptions.IgnoreCase)
+            Me.textboxPage.Text = HttpUtility.HtmlDecode(Regex.Replace(text, "<[^>]*>", ""))
             RaiseEvent DownloadComplete(Me, EventArgs.Empty)
         End Sub
         Public Sub Navigate2(ByVal url As String)
