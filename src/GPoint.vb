@@ -48,9 +48,10 @@ Public Class GPoint
     ''' <returns></returns>
     ''' <remarks></remarks>
     Private Function ConvertToDMS(ByVal source As String) As DMS
-        ' Expects a decimal string containing '.'. For example, "35.681236" gives degree 35,
-        ' minute 40 and second 52.450. A sign stays on the degree part only, so "-35.5" gives -35,
-        ' 30 and 0.0.
+        ' For example, "35.681236" gives degree 35, minute 40 and second 52.450. A sign stays on the
+        ' degree part only, so "-35.5" gives -35, 30 and 0.0. A string without '.' gets ".0", so
+        ' "35" gives 35, 0 and 0.0.
+        If source.IndexOf(".") < 0 Then source &= ".0"
         Dim result As New DMS
         result.Degree = source.Substring(0, source.IndexOf("."))
 

@@ -153,7 +153,7 @@ Public Class GMETemplateList
                     End Select
                     ' Without a name attribute, the file path is used as the display name.
                     newItem.Name = XML_getAttribute(HtmlTemplate, "name", TemplateFile)
-                    newItem.Path = Path.Combine(Me.TemplateDirectory, TemplateFile)
+                    newItem.Path = TemplateFile
                     newItem.Author = XML_getAttribute(HtmlTemplate, "author", "unknown")
                     newItem.Description = XML_getAttribute(HtmlTemplate, "description", "")
                     newItem.ExampleUrl = XML_getAttribute(HtmlTemplate, "example", "")

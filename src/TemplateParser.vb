@@ -267,7 +267,7 @@ Public Class TemplateParser
 
                                 For Each objAttr As XmlAttribute In childNode.Attributes()
                                     If Not filterObj Then
-                                        mOutputBuffer.Append(String.Format(" {0}=""{1}""", objAttr.Name, objAttr.Value))
+                                        mOutputBuffer.Append(String.Format(" {0}=""{1}""", objAttr.Name, HttpUtility.HtmlAttributeEncode(objAttr.Value)))
                                     Else
                                         If objAttr.Name <> GME_TT_ATTR Then
                                             With New Regex(REGEXP_TTPARSE)
@@ -546,6 +546,8 @@ Public Class TemplateParser
             ' The prefix is not checked here. An unknown prefix passes Nothing on, which gives an
             ' empty list. Only one property level is read after the prefix.
             Return getListProperty(mParam(valuePrefix), valueSuffix)
+        ElseIf varName.StartsWith("default.") Then
+            varName = varName.Substring(varName.IndexOf(".") + 1)
         End If
 
         If mParam.ContainsKey(varName) Then

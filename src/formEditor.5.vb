@@ -565,6 +565,7 @@ Partial Public Class formEditor
             Dim gm As GMarker = listGMarker(srcPoint)
             gm.Point.Latitude = newPoint.Latitude
             gm.Point.Longitude = newPoint.Longitude
+            DirtyFlag = True
             For Each lvItem As Windows.Forms.ListViewItem In listPoints.Items
                 If srcPoint.Equals(lvItem.Text, lvItem.SubItems(1).Text) Then
                     ' Return right after replacing the row leaves the loop before enumeration goes

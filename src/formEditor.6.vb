@@ -290,7 +290,7 @@ Partial Public Class formEditor
                                 Regex.Replace( _
                                 current, _
                                 " <!--GOOGLE_MAPS_START-->.*?<!--GOOGLE_MAPS_END--> ", _
-                                INJECT_START & strRenderingOutput & INJECT_END, _
+                                (INJECT_START & strRenderingOutput & INJECT_END).Replace("$", "$$"), _
                                 RegexOptions.IgnoreCase Or RegexOptions.IgnorePatternWhitespace Or RegexOptions.Singleline _
                             )
                         Else
@@ -400,7 +400,7 @@ Partial Public Class formEditor
             ' since it equals the initial "".
             If (lastPolyLineGenre <> marker.Genre) Then
                 'ジャンルの登録
-                sb.Append(String.Format("gme_genres.push('{0}');", marker.Genre))
+                sb.Append(String.Format("gme_genres.push('{0}');", escapeJavaScriptString(marker.Genre)))
             End If
 
             pointNo += 1

@@ -353,6 +353,8 @@ Partial Public Class formEditor
 
         Dim txt As TextBox = DirectCast(sender, TextBox)
         Dim url As String = CType(e.Data.GetData(DataFormats.Text), String)
+        ' A drop with only the URL format has no text to take, so the field stays as it is.
+        If url Is Nothing Then Return
         ' Only the text before the first line feed is kept, so a multi-line drop yields one line.
         If url.IndexOf(ControlChars.Lf) >= 0 Then
             url = url.Substring(0, url.IndexOf(ControlChars.Lf))

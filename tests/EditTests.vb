@@ -193,9 +193,11 @@ Public Class EditTests
                    Using ed As New Editor()
                        ed.Register("35", "139")
                        ed.Register("35", "135")
+                       ed.Call("set_DirtyFlag", False)
                        ed.SelectRow(0)
                        ed.Click("menuItemGSConvertOne2Tokyo")
                        Assert.Equal({"34.996714,139.003114", "35,135"}, ed.RowKeys())
+                       Assert.True(CBool(ed.Call("get_DirtyFlag")))
                        ed.SelectRow(0)
                        ed.Click("menuItemGSConvertOne2WGS84")
                        Assert.Equal({"35,139", "35,135"}, ed.RowKeys())
@@ -259,6 +261,7 @@ Public Class EditTests
                            File.WriteAllText(layout, "<TMPL name=""試作"" type=""part"" author=""作者A"" description=""説明B"" example=""http://example.jp/sample""></TMPL>")
                            ed.Click("buttonCustomTemplateRefresh")
                            Assert.Equal(3, layouts.Items.Count)
+                           Assert.True(File.Exists(CType(New GMETemplateList("template").Items(0), GMETemplateList.Template).Path))
                            For Each item As ListViewItem In layouts.Items
                                item.Selected = (item.Text = "[部分] 試作")
                            Next

@@ -219,6 +219,8 @@ Public Class GenerateTests
                        Assert.Contains("gme_map.centerAndZoom(new GPoint(3, 3), 3);gme_map.addControl(new GSmallMapControl());" & Environment.NewLine, script(0))
                        ed.Field(Of RadioButton)("radioMapControlPanelN").Checked = True
                        Assert.DoesNotContain("MapControl", script(0))
+                       ed.Register("5", "5", "", "O'Hara")
+                       Assert.Contains("gme_genres.push('O\'Hara');", script(0))
                    End Using
                End Sub)
     End Sub

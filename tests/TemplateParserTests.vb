@@ -30,6 +30,7 @@ Public Class TemplateParserTests
         Dim body As String = "<TMPL_HEAD>[<TMPL_VAR name=""Group"" />:</TMPL_HEAD><TMPL_VAR name=""Name"" /><TMPL_FOOT>]</TMPL_FOOT></TMPL_LOOP>"
         Assert.Equal("[a:A1A2B1]", Render("<TMPL_LOOP name=""L"">" & body, "L", Items()))
         Assert.Equal("[a:A1A2][b:B1]", Render("<TMPL_LOOP name=""L"" key=""Group"">" & body, "L", Items()))
+        Assert.Equal("[a:A1A2B1]", Render("<TMPL_LOOP name=""default.L"">" & body, "L", Items()))
         Assert.Equal("", Render("<TMPL_LOOP name=""Missing"">" & body))
     End Sub
 
@@ -94,6 +95,7 @@ Public Class TemplateParserTests
                           "<TMPL_VAR name=""P.Name"" />,<TMPL_VAR name=""Nope"" /></TMPL_LOOP>"
         Assert.Equal("G,G,in,p,<!-- [undefined:Nope] -->",
                      Render(t, "L", list, "Group", "G", "P", New Item With {.Name = "p"}))
+        Assert.Equal("35/0/0.0", Render("<TMPL_VAR name=""P.LatitudeDMSs"" />", "P", New GPoint("35", "139")))
     End Sub
 
 End Class
