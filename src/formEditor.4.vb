@@ -3,7 +3,7 @@
 Imports System.ComponentModel
 Imports System.Web
 Imports System.Xml
-Imports Microsoft.mshtml
+Imports mshtml
 
 #End Region
 

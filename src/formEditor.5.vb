@@ -554,8 +554,7 @@ Partial Public Class formEditor
         ' exact, so a round trip can move a point in the last rounded digit.
         Dim retLat As Double = srcLat - 0.00010695 * srcLat + 0.000017464 * srcLng + 0.0046017
         Dim retLng As Double = srcLng - 0.000046038 * srcLat - 0.000083043 * srcLng + 0.01004
-        Return New GPoint(Math.Round(srcLat - 0.00010695 * srcLat + 0.000017464 * srcLng + 0.0046017, 6).ToString(), _
-                          Math.Round(srcLng - 0.000046038 * srcLat - 0.000083043 * srcLng + 0.01004, 6).ToString(), True)
+        Return New GPoint(Math.Round(retLat, 6).ToString(), Math.Round(retLng, 6).ToString(), True)
     End Function
 
     Private Sub overwritePointData(ByVal srcPoint As GPoint, ByVal newPoint As GPoint)
@@ -623,7 +622,7 @@ Partial Public Class formEditor
         sb.Append(String.Format("http://{0}/", GoogleMapsServer))
         ' Without both coordinates the browser goes to the server root.
         If Me.textboxLatitude.Text <> "" AndAlso Me.textboxLongitude.Text <> "" Then
-            sb.Append(String.Format("maps?q=", GoogleMapsServer))
+            sb.Append("maps?q=")
             ' A leading minus becomes a hemisphere letter: -33.86, 151.21 gives "33.86S+151.21E".
             If textboxLatitude.Text.StartsWith("-") Then
                 sb.Append(String.Format("{0}S+", textboxLatitude.Text.Substring(1)))

@@ -1,4 +1,4 @@
-#Region "Original Imports"
+#Region "Imports"
 Imports System
 Imports System.IO
 Imports System.Xml
@@ -223,7 +223,7 @@ Partial Public Class formEditor
                 'カスタムデザインレイアウト使用
                 tp.Load(Path.Combine(fp, templateFileName))
                 ' If no listTemplate entry is found for the path, the output extension stays html.
-                Dim t As GMETemplateList.Template = CType(listTemplate.Item(Path.Combine(fp, templateFileName)), GMETemplateList.Template)
+                Dim t As GMETemplateList.Template = listTemplate.Item(Path.Combine(fp, templateFileName))
                 If Not IsNothing(t) Then
                     e = t.Ext
                 End If
@@ -285,11 +285,11 @@ Partial Public Class formEditor
                         ' IgnorePatternWhitespace drops the spaces written around the markers, so
                         ' the markers match even with no blanks beside them. Singleline lets the
                         ' block span lines, and the lazy .*? stops at the first END marker.
-                        If Regex.IsMatch(current, " <!--GOOGLE_MAPS_START-->.*?<!--GOOGLE_MAPS_END--> ", RegexOptions.IgnoreCase Or RegexOptions.IgnorePatternWhitespace Or RegexOptions.Singleline) Then
+                        If Regex.IsMatch(current, INJECT_START & ".*?" & INJECT_END, RegexOptions.IgnoreCase Or RegexOptions.IgnorePatternWhitespace Or RegexOptions.Singleline) Then
                             strRenderingOutput = _
                                 Regex.Replace( _
                                 current, _
-                                " <!--GOOGLE_MAPS_START-->.*?<!--GOOGLE_MAPS_END--> ", _
+                                INJECT_START & ".*?" & INJECT_END, _
                                 (INJECT_START & strRenderingOutput & INJECT_END).Replace("$", "$$"), _
                                 RegexOptions.IgnoreCase Or RegexOptions.IgnorePatternWhitespace Or RegexOptions.Singleline _
                             )
@@ -490,7 +490,7 @@ Partial Public Class formEditor
             Dim selectedItem As ListViewItem = Me.listCustomTemplate.SelectedItems(0)
             ' Tag is the template path and serves as the key into listTemplate. An unknown key
             ' leaves the detail fields unchanged.
-            Dim t As GMETemplateList.Template = CType(listTemplate.Item(CType(selectedItem.Tag, String)), GMETemplateList.Template)
+            Dim t As GMETemplateList.Template = listTemplate.Item(CType(selectedItem.Tag, String))
             If Not IsNothing(t) Then
                 Me.textboxTemplateAuthor.Text = t.Author
                 Me.textboxTemplateDescription.Text = t.Description

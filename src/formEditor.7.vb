@@ -53,7 +53,6 @@ Partial Public Class formEditor
                     Exit Do
                 Catch ex As WebException
                     ' タイムアウトが発生した時に対応
-                    Dim we As WebException = ex
                     If tryCnt = 3 Then
                         Throw
                     End If
@@ -229,7 +228,7 @@ Partial Public Class formEditor
                 ' with latitude and longitude. Replacing it at its index keeps its position until
                 ' the next sort.
                 If p.Equals(listItem.Text, listItem.SubItems(1).Text) = True Then
-                    listPoints.Items(CType(listItem, ListViewItem).Index) = GMarkerToListViewItem(marker)
+                    listPoints.Items(listItem.Index) = GMarkerToListViewItem(marker)
                     Exit For
                 End If
             Next
