@@ -170,20 +170,20 @@ Public Class TemplateParser
                             Case "TMPL_LOOP"
 
                                 Dim strListName As String = childNode.Attributes("name").Value
-                                Dim strPrevItems As ArrayList = ResolveListName(strListName, defaultObject)
+                                Dim loopItems As ArrayList = ResolveListName(strListName, defaultObject)
 
                                 If childNode.HasChildNodes Then
 
                                     ' Without a key, the head is shown once before the first item
                                     ' and the foot once after the last item of the whole list.
                                     If IsNothing(childNode.Attributes("key")) Then
-                                        For i As Integer = 0 To strPrevItems.Count - 1
-                                            Dim strSequence As typeLoopSequence = typeLoopSequence.RoomedItem
-                                            If i = 0 Then strSequence = strSequence Or typeLoopSequence.FirstItem
-                                            If i = strPrevItems.Count - 1 Then strSequence = strSequence Or typeLoopSequence.LastItem
+                                        For i As Integer = 0 To loopItems.Count - 1
+                                            Dim sequence As typeLoopSequence = typeLoopSequence.RoomedItem
+                                            If i = 0 Then sequence = sequence Or typeLoopSequence.FirstItem
+                                            If i = loopItems.Count - 1 Then sequence = sequence Or typeLoopSequence.LastItem
 
-                                            Dim objItem As Object = strPrevItems(i)
-                                            ParseRecurrence(childNode, objItem, strSequence)
+                                            Dim objItem As Object = loopItems(i)
+                                            ParseRecurrence(childNode, objItem, sequence)
                                         Next
                                     Else
                                         ' Grouped loop: the items are expected to be ordered by
@@ -194,28 +194,28 @@ Public Class TemplateParser
                                         Dim strKeyName As String = childNode.Attributes("key").Value
                                         Dim strPrevValue As String = ""
 
-                                        For i As Integer = 0 To strPrevItems.Count - 1
-                                            Dim strSequence As typeLoopSequence = typeLoopSequence.RoomedItem
+                                        For i As Integer = 0 To loopItems.Count - 1
+                                            Dim sequence As typeLoopSequence = typeLoopSequence.RoomedItem
 
-                                            Dim objItem As Object = strPrevItems(i)
+                                            Dim objItem As Object = loopItems(i)
                                             Dim objValue As Object = ResolveValueName(strKeyName, objItem)
 
                                             If Not strPrevValue = objValue Then
-                                                strSequence = strSequence Or typeLoopSequence.FirstItem
+                                                sequence = sequence Or typeLoopSequence.FirstItem
                                             End If
 
-                                            If i = strPrevItems.Count - 1 Then
-                                                strSequence = strSequence Or typeLoopSequence.LastItem
+                                            If i = loopItems.Count - 1 Then
+                                                sequence = sequence Or typeLoopSequence.LastItem
                                             Else
-                                                Dim objNextItem As Object = strPrevItems(i + 1)
+                                                Dim objNextItem As Object = loopItems(i + 1)
                                                 Dim objNextValue As Object = ResolveValueName(strKeyName, objNextItem)
 
                                                 If Not objValue = objNextValue Then
-                                                    strSequence = strSequence Or typeLoopSequence.LastItem
+                                                    sequence = sequence Or typeLoopSequence.LastItem
                                                 End If
                                             End If
 
-                                            ParseRecurrence(childNode, objItem, strSequence)
+                                            ParseRecurrence(childNode, objItem, sequence)
                                             strPrevValue = objValue
                                         Next
 
@@ -254,10 +254,10 @@ Public Class TemplateParser
                                 processTMPL_CDATA(childNode, defaultObject)
 
                             Case Else
-                                Dim filterObj As Boolean = False
+                                Dim hasTTAttribute As Boolean = False
 
                                 If XML_getAttribute(childNode, GME_TT_ATTR) <> "" Then
-                                    filterObj = True
+                                    hasTTAttribute = True
                                 End If
 
                                 ' An explicit closing tag is always written, so an empty element
@@ -266,7 +266,7 @@ Public Class TemplateParser
                                 mOutputBuffer.Append("<" + childNode.Name)
 
                                 For Each objAttr As XmlAttribute In childNode.Attributes()
-                                    If Not filterObj Then
+                                    If Not hasTTAttribute Then
                                         mOutputBuffer.Append(String.Format(" {0}=""{1}""", objAttr.Name, HttpUtility.HtmlAttributeEncode(objAttr.Value)))
                                     Else
                                         If objAttr.Name <> GME_TT_ATTR Then

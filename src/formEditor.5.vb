@@ -481,13 +481,13 @@ Partial Public Class formEditor
     ''' listed do nothing.
     ''' </summary>
     Private Sub listPoints_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles listPoints.ColumnClick
-        Dim lv As Windows.Forms.ColumnHeader = listPoints.Columns.Item(e.Column)
+        Dim column As Windows.Forms.ColumnHeader = listPoints.Columns.Item(e.Column)
         ' In genre mode every comparer sorts by genre first. The genre column uses the same
         ' comparer in both modes.
         If Me.menuCheckGenreSort.Checked Then
             '順に
             'ジャンル -> 緯度 -> 名称1 -> 住所1
-            Select Case lv.Text
+            Select Case column.Text
                 Case "緯度"
                     listPoints_Sort(New GMarkerGenrePointComparer)
                 Case "ジャンル"
@@ -498,7 +498,7 @@ Partial Public Class formEditor
                     listPoints_Sort(New GMarkerGenreAddressComparer)
             End Select
         Else
-            Select Case lv.Text
+            Select Case column.Text
                 Case "緯度"
                     listPoints_Sort(New GMarkerPointComparer)
                 Case "ジャンル"

@@ -217,23 +217,23 @@ Partial Public Class formEditor
             tp.AddParam("BuildDate", Today.ToString("yyyy/MM/dd"))
             tp.AddParam("BuildTime", Now.ToString("HH:mm:ss"))
             tp.AddParam("RenderingOrder", IIf(Me.checkRenderingOrder.Checked, "Yes", "No"))
-            Dim fp As String = Path.Combine(Application.StartupPath(), TMPL_FOLDER)
-            Dim e As String = "html"
+            Dim templateFolder As String = Path.Combine(Application.StartupPath(), TMPL_FOLDER)
+            Dim ext As String = "html"
             If Me.checkUseCustomTemplate.Checked Then
                 'カスタムデザインレイアウト使用
-                tp.Load(Path.Combine(fp, templateFileName))
+                tp.Load(Path.Combine(templateFolder, templateFileName))
                 ' If no listTemplate entry is found for the path, the output extension stays html.
-                Dim t As GMETemplateList.Template = listTemplate.Item(Path.Combine(fp, templateFileName))
+                Dim t As GMETemplateList.Template = listTemplate.Item(Path.Combine(templateFolder, templateFileName))
                 If Not IsNothing(t) Then
-                    e = t.Ext
+                    ext = t.Ext
                 End If
             Else
                 ' Without a custom template, a new file gets the full default page and the other
                 ' targets get the core fragment.
                 If Me.comboGenerateFunction.SelectedIndex = 0 Then
-                    tp.Load(Path.Combine(fp, TMPL_FILENAME_HTML_DEFAULT))
+                    tp.Load(Path.Combine(templateFolder, TMPL_FILENAME_HTML_DEFAULT))
                 Else
-                    tp.Load(Path.Combine(fp, TMPL_FILENAME_CORE_HTML_DEFAULT))
+                    tp.Load(Path.Combine(templateFolder, TMPL_FILENAME_CORE_HTML_DEFAULT))
                 End If
             End If
 
@@ -242,11 +242,11 @@ Partial Public Class formEditor
             ' copies the text to the clipboard.
             Select Case Me.comboGenerateFunction.SelectedIndex
                 Case 0
-                    If HTMLFile_MapData_SaveAs(tp.output(), False, e) Then
+                    If HTMLFile_MapData_SaveAs(tp.output(), False, ext) Then
                         MessageBox.Show("ファイル出力が完了しました。", "地図データ生成", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     End If
                 Case 1
-                    If HTMLFile_MapData_SaveAs(tp.output(), True, e) Then
+                    If HTMLFile_MapData_SaveAs(tp.output(), True, ext) Then
                         MessageBox.Show("ファイル出力が完了しました。", "地図データ生成", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     End If
                 Case 2
